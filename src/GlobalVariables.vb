@@ -44,7 +44,7 @@ Public Module GlobalVariables
     End Function
 
 
-Friend Sub SubscribeToPropertyChanged(callback As Action(Of String, Object))
+    Friend Sub SubscribeToPropertyChanged(callback As Action(Of String, Object))
         ' Each call adds another handler, so subscribing twice delivers every change twice.
         AddHandler PropertyChanged, Sub(name, value) callback(name, value)
     End Sub
