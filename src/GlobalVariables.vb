@@ -1,4 +1,3 @@
-Imports System.Runtime.CompilerServices
 Imports System.Reflection
 Public Module GlobalVariables
     ' Note in real life this should be auto-generated
